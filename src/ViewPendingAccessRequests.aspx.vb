@@ -18,9 +18,8 @@ Partial Public Class passwords_shared_viewpendingaccessrequests
     Protected WithEvents PopUpMessage As System.Web.UI.HtmlControls.HtmlGenericControl
     Protected WithEvents form1 As System.Web.UI.HtmlControls.HtmlForm
 
-    Public Sub New()
+    Protected Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
 
-        AddHandler RadGrid1.ItemDataBound, AddressOf RadGrid1_ItemDataBound
         AddHandler RadGrid2.ItemDataBound, AddressOf RadGrid2_ItemDataBound
 
     End Sub
@@ -34,6 +33,19 @@ Partial Public Class passwords_shared_viewpendingaccessrequests
             Common.QuerySessionStatus(Page.Request.Url.AbsolutePath)
             litHead.Text = Environment.NewLine & Common.ReturnCSSStyling()
             Session("ViewAccessRequests") = "False"
+
+        End If
+
+    End Sub
+
+    Protected Sub RadGrid2_ItemDataBound(ByVal sender As Object, ByVal e As Telerik.Web.UI.GridItemEventArgs)
+
+        If TypeOf e.Item Is GridDataItem Then
+
+            ' The Delete item carries its row's request in the same "AccessRequestID¿PasswordID" form
+            ' as the CommandArgument of RadGrid1's LinkButton.
+            Dim RadMenu2 As RadMenu = CType(e.Item.FindControl("RadMenu2"), RadMenu)
+            RadMenu2.Items(0).Items(0).Value = String.Format("{0}¿{1}", DataBinder.Eval(e.Item.DataItem, "AccessRequestID"), HttpUtility.HtmlEncode(DataBinder.Eval(e.Item.DataItem, "PasswordID")))
 
         End If
 

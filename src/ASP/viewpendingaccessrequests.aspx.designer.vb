@@ -11,6 +11,7 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope()>
     Public Class passwords_shared_viewpendingaccessrequests_aspx
         Inherits Global.passwords_shared_viewpendingaccessrequests
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Public Sub New()
             Me.AppRelativeVirtualPath = "~/passwords/shared/viewpendingaccessrequests.aspx"
