@@ -10,6 +10,7 @@ dotnet build src/App.vbproj -nologo -verbosity:quiet
 [ -f src/App_Data/accessrequests.db ] || sqlite3 src/App_Data/accessrequests.db < src/App_Data/schema.sql
 run=$(mktemp -d)
 trap 'kill $(jobs -p) 2>/dev/null; rm -rf "$run"' EXIT
+trap exit INT TERM
 cat > "$run/nginx.conf" <<CONF
 daemon off;
 pid $run/nginx.pid;
