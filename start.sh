@@ -35,6 +35,6 @@ http {
     }
 }
 CONF
-MONO_IOMAP=all fastcgi-mono-server4 /applications=/:"$site" /socket=tcp:127.0.0.1:$((port + 1)) &
+fastcgi-mono-server4 /applications=/:"$site" /socket=tcp:127.0.0.1:$((port + 1)) &
 echo "Serving http://127.0.0.1:$port/passwords/shared/viewpendingaccessrequests.aspx"
 nginx -c "$run/nginx.conf"
