@@ -67,7 +67,7 @@ Namespace Telerik.Web.UI
         Public Sub New()
             Style(HtmlTextWriterStyle.Display) = "none"
             For Each name As String In [Enum].GetNames(GetType(GridKnownFunction))
-                Items.Add(New RadMenuItem With {.Text = name, .Value = name, .PostBack = False})
+                Items.Add(New RadMenuItem With {.Text = name, .PostBack = False})
             Next
         End Sub
 
