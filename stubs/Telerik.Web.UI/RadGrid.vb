@@ -249,9 +249,10 @@ Namespace Telerik.Web.UI
             End If
 
             rows.Controls.Clear()
+            Dim visibleColumns As List(Of GridColumn) = Columns.FindAll(Function(c) c.Visible)
             For i As Integer = 0 To recordList.Count - 1
                 Dim item As New GridDataItem(recordList(i), i) With {.ID = "i" & i}
-                For Each column As GridColumn In Columns.Where(Function(c) c.Visible)
+                For Each column As GridColumn In visibleColumns
                     Dim cell As New TableCell()
                     cell.ApplyStyle(column.ItemStyle)
                     column.InitializeCell(cell, recordList(i))
