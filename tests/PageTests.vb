@@ -71,6 +71,7 @@ Public Class PageTests
             Dim second As String = data.AddRequest(requester, "2026-12-02 09:30:00", 0, data.User("approver"))
             Dim browser As New Browser()
             browser.SignIn(requester)
+            Assert.Contains("var grid = $find(""RadGrid2"");", browser.Html)
 
             browser.PostBack("RadGrid2$i1$RadMenu2", "0:0")
             Assert.False(data.RequestExists(second))

@@ -97,8 +97,9 @@ Namespace ASP
                 "                var item = args.get_item();" & vbCrLf &
                 "                " & vbCrLf &
                 "                if (item.get_value() != ""RootMenu"") {" & vbCrLf &
+                "                    currentRowIndex = menu.get_element().closest(""tr"").sectionRowIndex;" & vbCrLf &
                 "                    var grid = $find(""")
-            output.Write(RadAjaxManager1.ClientID)
+            output.Write(RadGrid2.ClientID)
             output.Write(""");" & vbCrLf &
                 "                    var masterTable = grid.get_masterTableView();" & vbCrLf &
                 "                    var currentRow = masterTable.get_dataItems()[currentRowIndex];" & vbCrLf & vbCrLf &

@@ -26,7 +26,8 @@
                 var item = args.get_item();
                 
                 if (item.get_value() != "RootMenu") {
-                    var grid = $find("<%=RadAjaxManager1.ClientID %>");
+                    currentRowIndex = menu.get_element().closest("tr").sectionRowIndex;
+                    var grid = $find("<%=RadGrid2.ClientID %>");
                     var masterTable = grid.get_masterTableView();
                     var currentRow = masterTable.get_dataItems()[currentRowIndex];
 
