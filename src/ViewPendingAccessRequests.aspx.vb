@@ -55,7 +55,7 @@ Partial Public Class passwords_shared_viewpendingaccessrequests
 
         ' Only the first "¿"-separated field, the access request ID, is used; any further fields
         ' are ignored.
-        Dim value() As String = e.Item.Value.ToString.Split("¿"c)
+        Dim value() As String = e.Item.Value.Split("¿"c)
 
         Select Case e.Item.Text
 
@@ -68,7 +68,7 @@ Partial Public Class passwords_shared_viewpendingaccessrequests
                 Dim strToShow As String = "displayPopupMessage('Access Request Successfully Deleted');"
                 ' Startup scripts sharing the same type and key are emitted once per response, so
                 ' one message appears.
-                System.Web.UI.ScriptManager.RegisterStartupScript(Me, Me.GetType(), "runJavaScript", strToShow.ToString, True)
+                System.Web.UI.ScriptManager.RegisterStartupScript(Me, Me.GetType(), "runJavaScript", strToShow, True)
 
         End Select
 
@@ -131,8 +131,8 @@ Partial Public Class passwords_shared_viewpendingaccessrequests
 
         ' The count stored in the session is pushed to the top-level window so its pending-request
         ' counter matches.
-        Dim str As String = ("top.updatePendingAccessRequestsCount('" & Session("AccessRequestCount") & "');")
-        System.Web.UI.ScriptManager.RegisterStartupScript(Me, Me.GetType(), "viewAccessRequest", str.ToString, True)
+        Dim str As String = "top.updatePendingAccessRequestsCount('" & Session("AccessRequestCount") & "');"
+        System.Web.UI.ScriptManager.RegisterStartupScript(Me, Me.GetType(), "viewAccessRequest", str, True)
 
     End Sub
 
